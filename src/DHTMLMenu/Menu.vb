@@ -66,7 +66,7 @@ Namespace DHTMLMenu
                 Return _Index
             End Get
             Set(ByVal Value As Integer)
-                _Index = 0
+                _Index = Value
             End Set
         End Property
 
