@@ -111,6 +111,22 @@ Public Class PercentageBar
     End Property
 
     ''' <summary>
+    ''' Mono's page parser cannot choose between Width, Height or BorderStyle and the WebControl
+    ''' properties they hide, so it hands their markup values on as attributes. They are taken
+    ''' into the properties here, before view state tracking starts.
+    ''' </summary>
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        Dim Name As String
+        For Each Name In New String() {"Width", "Height", "BorderStyle"}
+            If Not Me.Attributes(Name) Is Nothing Then
+                CallByName(Me, Name, CallType.Let, Me.Attributes(Name))
+                Me.Attributes.Remove(Name)
+            End If
+        Next
+        MyBase.OnInit(e)
+    End Sub
+
+    ''' <summary>
     ''' The markup is built entirely by Draw, so the base tag, CssClass and attributes are not
     ''' rendered. Only Style keys reach the outer table.
     ''' </summary>
