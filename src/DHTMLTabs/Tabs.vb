@@ -71,7 +71,7 @@ Namespace DHTMLTabs
 
         ''' <summary>
         ''' Returning True makes ASP.NET call RaisePostDataChangedEvent. A missing or non-numeric
-        ''' field makes CInt throw. The catch then keeps the previous index and reports no change.
+        ''' field makes Integer.Parse throw. The catch then keeps the previous index and reports no change.
         ''' </summary>
         Public Overridable Function LoadPostData(ByVal postDataKey As String, ByVal postCollection As System.Collections.Specialized.NameValueCollection) As Boolean Implements System.Web.UI.IPostBackDataHandler.LoadPostData
             'Get data from previous roundtrip...
@@ -79,7 +79,7 @@ Namespace DHTMLTabs
 
             Try
                 'Get current state...
-                SelectedTabIndex = CInt(Convert.ToString(postCollection.Item(Me.UniqueID)))
+                SelectedTabIndex = Integer.Parse(postCollection.Item(Me.UniqueID))
                 Return (SelectedTabIndex <> PreviousTabIndex)
             Catch
                 Return (False)
@@ -155,7 +155,7 @@ Namespace DHTMLTabs
                     writer.Write(">"c)
                     writer.WriteLine()
                     writer.WriteBeginTag("a")
-                    writer.WriteAttribute("style", "TabLink") 'add style
+                    writer.WriteAttribute("class", "TabLink")
                     ' Calls the per-instance client object created in RegisterScriptBlocks. The
                     ' variable name must match the one declared there.
                     writer.WriteAttribute("onclick", "JavaScript: __RalleRia_TabControl" & Me.UniqueID & ".showTab(" & i.ToString & ");")
@@ -202,8 +202,8 @@ Namespace DHTMLTabs
                 writer.WriteBeginTag("td")
                 writer.WriteAttribute("class", "MainTab")
                 ' Must span the header row of 4 cells per tab plus the closer. For example, 3 tabs
-                ' give 13 cells and colspan 22.
-                writer.WriteAttribute("colspan", Math.Floor(CDbl((_TabPages.Count * 4) + 10)).ToString)
+                ' give 13 cells and colspan 13.
+                writer.WriteAttribute("colspan", Math.Floor(CDbl((_TabPages.Count * 4) + 1)).ToString)
                 writer.Write(">"c)
                 writer.WriteLine()
 
