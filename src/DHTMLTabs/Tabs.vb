@@ -71,7 +71,8 @@ Namespace DHTMLTabs
 
         ''' <summary>
         ''' Returning True makes ASP.NET call RaisePostDataChangedEvent. A missing or non-numeric
-        ''' field makes Integer.Parse throw. The catch then keeps the previous index and reports no change.
+        ''' field makes Integer.Parse throw. The catch then keeps the previous index and reports
+        ''' no change.
         ''' </summary>
         Public Overridable Function LoadPostData(ByVal postDataKey As String, ByVal postCollection As System.Collections.Specialized.NameValueCollection) As Boolean Implements System.Web.UI.IPostBackDataHandler.LoadPostData
             'Get data from previous roundtrip...
