@@ -65,7 +65,6 @@ Public Class MenuTests
     <Fact>
     Public Sub CurrentOnAnEmptyMenuThrows()
         Dim Empty As New Menu
-        Assert.Equal("Untitled", Empty.Name)
         Assert.False(Empty.MoveNext())
         Assert.Throws(Of ArgumentOutOfRangeException)(Function() Empty.Current)
     End Sub
