@@ -50,15 +50,17 @@ Public Class MenuTests
             Labels.Add(Item.Label)
         Next
         Assert.Equal(New String() {"Home", "Products", "Contact"}, Labels)
-        Assert.Equal(0, Main.Index)
 
-        Assert.True(Main.MoveNext())
-        Assert.Equal("Products", CType(Main.Current, MenuItem).Label)
-        Main.Index = 2
-        Assert.Equal("Contact", CType(Main.Current, MenuItem).Label)
-        Assert.False(Main.MoveNext())
+        Dim Walked As New List(Of String)
+        While Main.MoveNext()
+            Walked.Add(CType(Main.Current, MenuItem).Label)
+        End While
+        Assert.Equal(Labels, Walked)
         Assert.Equal(2, Main.Index)
+        Main.Index = 1
+        Assert.Equal("Products", CType(Main.Current, MenuItem).Label)
         Main.Reset()
+        Assert.True(Main.MoveNext())
         Assert.Equal("Home", CType(Main.Current, MenuItem).Label)
     End Sub
 

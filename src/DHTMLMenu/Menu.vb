@@ -60,7 +60,7 @@ Namespace DHTMLMenu
             Return (_MenuItems.GetEnumerator)
         End Function
 
-        Private _Index As Integer = 0
+        Private _Index As Integer = -1
         Public Property Index() As Integer
             Get
                 Return _Index
@@ -71,7 +71,8 @@ Namespace DHTMLMenu
         End Property
 
         ''' <summary>
-        ''' On an empty collection, the collection indexer throws instead of returning Nothing.
+        ''' Before the first MoveNext, or on an empty collection, the collection indexer throws
+        ''' instead of returning Nothing.
         ''' </summary>
         Public ReadOnly Property Current() As Object Implements System.Collections.IEnumerator.Current
             Get
@@ -95,7 +96,7 @@ Namespace DHTMLMenu
         End Function
 
         Public Sub Reset() Implements System.Collections.IEnumerator.Reset
-            _Index = 0
+            _Index = -1
         End Sub
 
     End Class
