@@ -53,14 +53,17 @@ Public Class TabsTests
         Dim Page As New TestPage
         Dim TabControl As Tabs = NewTabs("Tabs1", "SubMenu", "Flyoutmenu", "Dropdown")
         TabControl.SelectedTabIndex = 2
+        Dim Unnamed As Tabs = NewTabs(Nothing, "One", "Two")
+        Unnamed.SelectedTabIndex = 1
 
-        Dim Html As String = Page.Serve(TabControl)
+        Dim Html As String = Page.Serve(TabControl, Unnamed)
 
         Assert.Contains("<td class=""MainTab"" colspan=""13"">", Html)
         Assert.Contains("class=""ActiveMiddleTab"" id=""RalleRia_TabControlTabs1_TabHeader_2_1""", Html)
         Assert.Contains("class=""ActiveTab""><span><span>Dropdown content</span>", Html)
         Assert.Contains("class=""DisabledTab""><span><span>SubMenu content</span>", Html)
         Assert.Equal("2", Page.HiddenFields("Tabs1"))
+        Assert.Contains("class=""ActiveTab""><span><span>Two content</span>", Html)
     End Sub
 
     <Fact>

@@ -60,10 +60,10 @@ Namespace DHTMLTabs
         ''' </summary>
         Public Property SelectedTabIndex() As Integer
             Get
-                Return (CInt(Me.ViewState("RalleRia_TabControl" & Me.UniqueID & "_SelectedTabIndex")))
+                Return (CInt(Me.ViewState("RalleRia_TabControl_SelectedTabIndex")))
             End Get
             Set(ByVal NewValue As Integer)
-                Me.ViewState("RalleRia_TabControl" & Me.UniqueID & "_SelectedTabIndex") = NewValue
+                Me.ViewState("RalleRia_TabControl_SelectedTabIndex") = NewValue
             End Set
         End Property
 
