@@ -281,6 +281,7 @@ Namespace DHTMLTabs
                 Dim tr As IO.StreamReader = New IO.StreamReader(sr)
 
                 _Script = tr.ReadToEnd()
+                tr.Close()
 
                 _Script = _Script.Replace(Constants.TabCountString, _TabPages.Count)
                 _Script = _Script.Replace(Constants.UniqueID, UniqueID)
@@ -307,6 +308,7 @@ Namespace DHTMLTabs
         End Sub
 
         Protected Overrides Sub OnPreRender(ByVal e As System.EventArgs)
+            MyBase.OnPreRender(e)
             RegisterScriptBlocks()
         End Sub
 
