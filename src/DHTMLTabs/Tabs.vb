@@ -204,7 +204,7 @@ Namespace DHTMLTabs
                 writer.WriteAttribute("class", "MainTab")
                 ' Must span the header row of 4 cells per tab plus the closer. For example, 3 tabs
                 ' give 13 cells and colspan 13.
-                writer.WriteAttribute("colspan", Math.Floor(CDbl((_TabPages.Count * 4) + 1)).ToString)
+                writer.WriteAttribute("colspan", ((_TabPages.Count * 4) + 1).ToString)
                 writer.Write(">"c)
                 writer.WriteLine()
 
@@ -324,9 +324,9 @@ Namespace DHTMLTabs
         ''' </summary>
         Protected Overrides Sub AddParsedSubObject(ByVal obj As Object)
             Try
-                Dim TabPage As New TabPage
+                Dim TabPage As TabPage
 
-                If obj.GetType Is TabPage.GetType Then
+                If obj.GetType Is GetType(TabPage) Then
                     TabPage = CType(obj, TabPage)
 
                     _TabPages.Add(TabPage)
