@@ -67,7 +67,7 @@ Namespace DHTMLTabs
             End Set
         End Property
 
-#Region "IPostBackHandler"
+#Region "IPostBackDataHandler"
 
         ''' <summary>
         ''' Returning True makes ASP.NET call RaisePostDataChangedEvent. A missing or non-numeric
