@@ -135,23 +135,20 @@ Public Class PercentageBar
     End Sub
 
     Friend Function Draw() As String
-        Dim len, len2 As Integer
+        Dim RemainderWidth, FilledWidth As Integer
         Dim sThisStyle As String
         Dim s As New Text.StringBuilder
-
-        len2 = 0
 
         'as product of pc, pw
         If Me.Percentage > 0 Then
             ' Filled cell width in pixels. For example, Width 50 and Percentage 75 give 37.5,
             ' which CInt rounds to 38. Above 100 the fill is wider than Width.
-            len2 = CInt((Me.Width / 100) * Me.Percentage)
+            FilledWidth = CInt((Me.Width / 100) * Me.Percentage)
         Else
-            len2 = 0
+            FilledWidth = 0
         End If
 
         Dim strStyle As String = ""
-        sThisStyle = ""
         ' Copies the control's Style entries into the outer table's inline style as "key:
         ' value; ".
         For Each sThisStyle In (Me.Style.Keys)
@@ -160,20 +157,20 @@ Public Class PercentageBar
 
         ' The unfilled remainder. For example, 50 - 38 = 12. It goes negative when Percentage
         ' is over 100.
-        len = Me.Width - len2
+        RemainderWidth = Me.Width - FilledWidth
 
         s.Append("<table cellpadding=""0"" cellspacing=""2"" style=""" & strStyle & """><tr><td valign=""bottom"">" & vbCrLf)
 
         s.Append("<table cellpadding=""0"" cellspacing=""0"" style=""background-color : " & Me.BackgroundColour & "; border : " & Me.BorderStyle & """ width=""" & Me.Width.ToString & """ height=""" & Me.Height & """>" & vbCrLf)
         s.Append("<tr height=""" & Me.Height.ToString & """>" & vbCrLf)
-        s.Append("<td nowrap bgcolor=""" & Me.ForegroundColour & """ style=""background-color : " & Me.ForegroundColour & ";"" width=""" & len2 & """></td>" & vbCrLf)
+        s.Append("<td nowrap bgcolor=""" & Me.ForegroundColour & """ style=""background-color : " & Me.ForegroundColour & ";"" width=""" & FilledWidth & """></td>" & vbCrLf)
 
         ' At 99 and above the remainder cell is dropped and the filled cell alone spans the
         ' bar. The dot, drawn in the background colour, keeps the remainder cell from being
         ' empty.
         If Me.Percentage < 99 Then
             'avoid final blank for 100%
-            s.Append("<td nowrap bgcolor=""" & Me.BackgroundColour & """ style=""background-color : " & Me.BackgroundColour & ";"" width=""" & len & """><font size=""-7"" color=""" & Me.BackgroundColour & """>.</font></td>" & vbCrLf)
+            s.Append("<td nowrap bgcolor=""" & Me.BackgroundColour & """ style=""background-color : " & Me.BackgroundColour & ";"" width=""" & RemainderWidth & """><font size=""-7"" color=""" & Me.BackgroundColour & """>.</font></td>" & vbCrLf)
         End If
 
         s.Append("</table>" & vbCrLf)
